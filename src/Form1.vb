@@ -411,4 +411,83 @@ Partial Public Class Form1
         Next x
         Return a
     End Function
+    ''' <summary>
+    ''' Finds the next block after u whose countdown starts at $89 (its repeat counts down from $09
+    ''' and is skipped), and leaves u at its first byte after the nine countdown bytes.
+    ''' </summary>
+    Function nextblock(ByRef u As Integer) As Boolean
+        Do
+            u = findstart(u)
+            If u < 0 Then Return False
+            ' The byte marker is two pulses.
+            u += 2
+            If safegetbyte(u) > 128 Then
+                For i = 1 To 8
+                    safegetbyte(u)
+                Next
+                Return True
+            End If
+        Loop
+    End Function
+    ''' <summary>
+    ''' Guesses the machine of the .tap in prg from its pulses, then decodes the file that starts
+    ''' at the command line's tappos, or the first, into prg.
+    ''' </summary>
+    Sub readtap()
+        ' The leader's pulses set the bands: short about $30, medium $42, long $56 on a C64 tape.
+        For i = 20 To Math.Min(10019, prg.Length - 1)
+            sum += prg(i)
+        Next
+        Dim avg As Integer = sum / 10000
+        sh1 = avg / 2
+        sh2 = avg * 1.19
+        med1 = sh2 - 1
+        med2 = avg * 1.58
+        lo1 = med2 - 1
+        lo2 = avg * 2.2
+        checkfreq(sum)
+        Button7.Enabled = True
+        etool.Enabled = True
+        Dim u As Integer = 20
+        Dim args = My.Application.CommandLineArgs
+        If args.Count = 3 AndAlso args(1) = "tappos" Then u = Val(args(2))
+        If Not nextblock(u) Then
+            print("No file header found on the tape.")
+            Exit Sub
+        End If
+        ' The header: file type, start and end address, the name in 16 bytes.
+        Dim head(191) As Byte
+        Dim b As Integer
+        For i = 0 To 191
+            b = safegetbyte(u)
+            If b < 0 Then filfel += 1 Else head(i) = b
+        Next
+        sa = head(1) + head(2) * 256
+        ea = head(3) + head(4) * 256
+        print("Tape file: " & cbmname(head, 5, 16) & ", from $" & Hex(sa) & " to $" & Hex(ea))
+        Dim data(Math.Max(ea - sa, 0) + 1) As Byte
+        data(0) = head(1)
+        data(1) = head(2)
+        If nextblock(u) Then
+            For i = 2 To data.Length - 1
+                b = safegetbyte(u)
+                If b < 0 Then filfel += 1 Else data(i) = b
+            Next
+        Else
+            print("No data block found after the header.")
+        End If
+        prg = data
+        hbp = 1
+        print("Bits read again:" & Str(antalfel) & ", bytes repaired:" & Str(bytefel) & ", bytes not readable:" & Str(filfel))
+        Label2.Text = prg.Length & " bytes"
+        Label2.Visible = True
+        Button5.Enabled = True
+        Button6.Enabled = True
+        Dim nxt As Integer = u
+        If nextblock(nxt) Then
+            tappos = u
+            Button2.Enabled = True
+            print("More files follow on the tape: Change reads the next.")
+        End If
+    End Sub
 End Class

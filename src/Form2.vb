@@ -76,7 +76,7 @@ Public Class Form2
         Next
         If locase AndAlso ny <> ny.ToLower() Then found = True
 
-        If found = False Then
+        If found = False AndAlso ny.Length >= 3 Then
             RichTextBox1.Text = result + ny
         Else
             RichTextBox1.Text = result

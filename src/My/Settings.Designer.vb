@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.software-home.example/software/prgstarter/news.txt")>  _
+        Public ReadOnly Property NewsUrl() As String
+            Get
+                Return CType(Me("NewsUrl"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
