@@ -476,18 +476,18 @@ Partial Public Class Form1
         Else
             print("No data block found after the header.")
         End If
-        prg = data
-        hbp = 1
         print("Bits read again:" & Str(antalfel) & ", bytes repaired:" & Str(bytefel) & ", bytes not readable:" & Str(filfel))
-        Label2.Text = prg.Length & " bytes"
-        Label2.Visible = True
-        Button5.Enabled = True
-        Button6.Enabled = True
         Dim nxt As Integer = u
         If nextblock(nxt) Then
             tappos = u
             Button2.Enabled = True
             print("More files follow on the tape: Change reads the next.")
         End If
+        prg = data
+        hbp = 1
+        Label2.Text = prg.Length & " bytes"
+        Label2.Visible = True
+        Button5.Enabled = True
+        Button6.Enabled = True
     End Sub
 End Class

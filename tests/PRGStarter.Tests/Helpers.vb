@@ -20,6 +20,7 @@ Module Helpers
         Loop
         Environment.SetEnvironmentVariable("PATH", Path.Combine(d, "stubs", "vice") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Directory.CreateDirectory(Work)
+        Directory.CreateDirectory(Settings)
         Environment.CurrentDirectory = Work
     End Sub
 
@@ -36,20 +37,30 @@ Module Helpers
     ''' start, calls check with it, then closes it. Timer1 is stopped so the test host never ends.
     ''' </summary>
     Sub Run(args As String(), check As Action(Of Form1), Optional before As Action = Nothing)
+        OnThread(
+            Sub()
+                GetType(Module1).TypeInitializer.Invoke(Nothing, Nothing)
+                GetType(Form1).TypeInitializer.Invoke(Nothing, Nothing)
+                GetType(ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(My.MyProject.Application, New ReadOnlyCollection(Of String)(args))
+                If before IsNot Nothing Then before()
+                Dim f As Form1 = My.MyProject.Forms.Form1
+                f.Show()
+                Application.DoEvents()
+                f.Timer1.Stop()
+                check(f)
+                f.Close()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body on a new thread, which has default forms of its own.
+    ''' </summary>
+    Sub OnThread(body As Action)
         Dim err As Exception = Nothing
         Dim t As New Thread(
             Sub()
                 Try
-                    GetType(Module1).TypeInitializer.Invoke(Nothing, Nothing)
-                    GetType(Form1).TypeInitializer.Invoke(Nothing, Nothing)
-                    GetType(ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(My.MyProject.Application, New ReadOnlyCollection(Of String)(args))
-                    If before IsNot Nothing Then before()
-                    Dim f As Form1 = My.MyProject.Forms.Form1
-                    f.Show()
-                    Application.DoEvents()
-                    f.Timer1.Stop()
-                    check(f)
-                    f.Close()
+                    body()
                 Catch ex As Exception
                     err = ex
                 End Try
@@ -61,13 +72,13 @@ Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Clicks button in form once it shows (modal dialogs block the test otherwise).
+    ''' Does what the user does in form once it shows (a modal dialog blocks the test otherwise).
     ''' </summary>
-    Sub ClickWhenShown(form As Form, button As Button)
+    Sub WhenShown(form As Form, action As Action)
         Dim h As EventHandler = Nothing
         h = Sub()
                 RemoveHandler form.Shown, h
-                button.PerformClick()
+                action()
             End Sub
         AddHandler form.Shown, h
     End Sub
@@ -78,6 +89,13 @@ Module Helpers
 
     Function Shared_(name As String) As Object
         Return GetType(Form1).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+    End Function
+
+    ''' <summary>
+    ''' The arguments that shell2 gave the first emulator it started.
+    ''' </summary>
+    Function Launched() As String
+        Return CType(Shared_("objProcess"), Process).StartInfo.Arguments
     End Function
 
     ''' <summary>
