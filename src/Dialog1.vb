@@ -47,8 +47,7 @@ Public Class Dialog1
     End Sub
 
     ''' <summary>
-    ''' Loads the chosen file into Form1. When Form1 is already showing, it starts it as well;
-    ''' from Load, Shown starts it.
+    ''' Loads the chosen file into Form1 and starts it.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click, ListBox1.DoubleClick
         If ListBox1.SelectedIndex < 0 Then Exit Sub
@@ -57,7 +56,7 @@ Public Class Dialog1
         Me.Close()
         Form1.print("")
         Form1.choose(order(ListBox1.SelectedIndex))
-        If Form1.Visible And Not start = "" Then Form1.shell2(start)
+        If Not start = "" Then Form1.shell2(start)
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click

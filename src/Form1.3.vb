@@ -387,6 +387,8 @@ nad:
                         If args(i) = "sorted" Then sorted = " sorted" Else lastclicked = args(i)
                     Next
                     If Not Dialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then End
+                    ' Dialog1 has started the chosen file, so Shown does not.
+                    start = ""
                 Else
                     Dim n As Integer = 1
                     For i = filetable(0) To 1 Step -1
@@ -427,7 +429,6 @@ nad:
             start = "x64.exe " & file
             Exit Sub
         End If
-        print("Load address:" & Str(sa) & " ($" & Hex(sa) & "), length:" & Str(l) & " bytes")
         Dim pic As pictureformat = pictureformat.none
         If sa = &H6000 And l = 10003 Then pic = pictureformat.koala
         If sa = &H5C00 And l = 9218 Then pic = pictureformat.doodles
@@ -455,6 +456,7 @@ nad:
             print("Text (" & procent & "% text characters), shown in the text window.")
             Exit Sub
         End If
+        print("Load address:" & Str(sa) & " ($" & Hex(sa) & "), length:" & Str(l) & " bytes")
         explanation = ""
         Dim emu As String
         Select Case sa
