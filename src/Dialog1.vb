@@ -5,18 +5,17 @@ Public Class Dialog1
     Private order As New List(Of Integer)
 
     ''' <summary>
-    ''' Name, type and blocks of the image's file n, and its name alone in name.
+    ''' Name, type and blocks of the image's file n.
     ''' </summary>
-    Function entry(ByVal n As Integer, Optional ByRef name As String = "") As String
+    Function entry(ByVal n As Integer) As String
         Dim p As Integer = filetable(n)
+        Dim name As String = Form1.entryname(n).PadRight(17)
         If type = ".t64" Then
-            name = Form1.cbmname(d64, p + 16, 16)
             Dim length As Integer = d64(p + 4) + d64(p + 5) * 256 - d64(p + 2) - d64(p + 3) * 256
-            Return name.PadRight(17) & "PRG" & Str(Int((length + 253) / 254))
+            Return name & "PRG" & Str(Int((length + 253) / 254))
         End If
-        name = Form1.cbmname(d64, p + 5, 16)
         Dim kind As String = Mid("DELSEQPRGUSRREL???", (d64(p + 2) And 7) * 3 + 1, 3)
-        Return name.PadRight(17) & kind & Str(d64(p + 30) + d64(p + 31) * 256)
+        Return name & kind & Str(d64(p + 30) + d64(p + 31) * 256)
     End Function
 
     ''' <summary>

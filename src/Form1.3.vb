@@ -296,13 +296,7 @@ nad:
             If My.Computer.FileSystem.FileExists(extname) Then external = My.Computer.FileSystem.ReadAllText(extname)
         Catch
         End Try
-        If Not external = "" Then
-            ' Named the way setupetool names it.
-            Dim j As String = external
-            If InStr(j, "\") Then j = Strings.Right(j, j.Length - InStrRev(j, "\"))
-            If InStr(j, ".exe") Then j = Strings.Left(j, j.Length - 4)
-            etool.Text = j
-        End If
+        If Not external = "" Then nametool()
         Dim args = My.Application.CommandLineArgs
         If args.Count = 0 Then
             print("Open a Commodore file (prg, p00, d64, t64, tap, crt, seq...) with PRG Starter, and it starts it in the VICE emulator of the machine it is made for.")
@@ -534,6 +528,14 @@ nad:
     End Function
 
     ''' <summary>
+    ''' The name of the image's file n.
+    ''' </summary>
+    Function entryname(ByVal n As Integer) As String
+        If type = ".t64" Then Return cbmname(d64, filetable(n) + 16, 16)
+        Return cbmname(d64, filetable(n) + 5, 16)
+    End Function
+
+    ''' <summary>
     ''' Sectors on track t: 21, 19, 18 and 17 by zone on a 1541, again from track 36 on the second
     ''' side of a 1571, and 40 on every track of a 1581.
     ''' </summary>
@@ -622,11 +624,9 @@ nad:
             For i = o To Math.Min(en, d64.Length) - 1
                 data.Add(d64(i))
             Next
-            d64file = cbmname(d64, p + 16, 16)
         Else
             ' File type at 2 (1 is SEQ), the first track and sector at 3 and 4, the name at 5.
             If (d64(p + 2) And 7) = 1 Then seq = n
-            d64file = cbmname(d64, p + 5, 16)
             Dim t As Integer = d64(p + 3)
             Dim s As Integer = d64(p + 4)
             Dim sects As Integer = 0
@@ -634,7 +634,7 @@ nad:
                 Dim q As Integer = tspos(t, s)
                 sects += 1
                 If q < 0 Or sects > d64.Length / 256 Then
-                    print("The chain of " & d64file & " leaves the image or loops: the image is damaged.")
+                    print("The chain of " & entryname(n) & " leaves the image or loops: the image is damaged.")
                     Exit Sub
                 End If
                 ' The last sector holds a 0 and the position of its last byte.
@@ -648,6 +648,7 @@ nad:
             Loop
         End If
         prg = data.ToArray()
+        d64file = entryname(n)
         internal = d64file
         lastclicked = CStr(n)
         file = Chr(34) & ofile & Chr(34)

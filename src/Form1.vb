@@ -278,17 +278,23 @@ Partial Public Class Form1
                 Try
                     ' The file is overwritten, not appended to.
                     My.Computer.FileSystem.WriteAllText(extname, external, False)
-                    Dim j As String = external
-                    If InStr(j, "\") Then j = Strings.Right(j, j.Length - InStrRev(j, "\"))
-                    ' The test is case-sensitive, so ".EXE" keeps its extension on the button.
-                    If InStr(j, ".exe") Then j = Strings.Left(j, j.Length - 4)
-                    etool.Text = j
+                    nametool()
                 Catch ex As Exception
                     MsgBox("Error: Could not save settings to " & extname)
                 End Try
             Case Windows.Forms.DialogResult.No
                 Exit Select
         End Select
+    End Sub
+    ''' <summary>
+    ''' Names the Ext.Tool button after the external tool's file.
+    ''' </summary>
+    Sub nametool()
+        Dim j As String = external
+        If InStr(j, "\") Then j = Strings.Right(j, j.Length - InStrRev(j, "\"))
+        ' The test is case-sensitive, so ".EXE" keeps its extension on the button.
+        If InStr(j, ".exe") Then j = Strings.Left(j, j.Length - 4)
+        etool.Text = j
     End Sub
     Private sw As New Stopwatch
     Private Shared objProcess As Process
