@@ -5,9 +5,13 @@ Public Class Dialog2
             Dim Key As Microsoft.Win32.RegistryKey
             Key = My.Computer.Registry.ClassesRoot.OpenSubKey("." & ext, False)
             ' Reads the ProgID named by the extension key before that key is deleted below, since
-            ' its name would be lost afterwards. A missing key or value throws and is ignored.
-            My.Computer.Registry.ClassesRoot.DeleteSubKeyTree(Key.GetValue(""))
-            Key.Close
+            ' its name would be lost afterwards. A missing key or value throws and is ignored, and
+            ' the key is closed all the same.
+            Try
+                My.Computer.Registry.ClassesRoot.DeleteSubKeyTree(Key.GetValue(""))
+            Finally
+                Key.Close
+            End Try
         Catch ex As Exception
         End Try
         Try
@@ -17,10 +21,14 @@ Public Class Dialog2
         Try
             ' For ext "d64" this maps .d64 to d64_auto_file, under which the open command below is
             ' written.
-            My.Computer.Registry.ClassesRoot.CreateSubKey("." & ext).SetValue("", ext & "_auto_file", Microsoft.Win32.RegistryValueKind.String)
-            ' %l becomes the opened file's full path. The quotes keep a path with spaces as one
-            ' argument.
-            My.Computer.Registry.ClassesRoot.CreateSubKey(ext & "_auto_file\shell\open\command").SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            Dim Key As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("." & ext)
+            Key.SetValue("", ext & "_auto_file", Microsoft.Win32.RegistryValueKind.String)
+            Key.Close
+            ' %l becomes the opened file's full path. The quotes keep a path with spaces, the
+            ' program's own and the file's, as one argument.
+            Key = My.Computer.Registry.ClassesRoot.CreateSubKey(ext & "_auto_file\shell\open\command")
+            Key.SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            Key.Close
         Catch ex As Exception
             MsgBox("Could not associate ." & ext & " to PRG Starter. Please do it manually.")
         End Try

@@ -13,7 +13,7 @@ Public Class SetupTests
                 d.ShowDialog()
             End Sub)
         Assert.Equal("prg_auto_file", Registry.ClassesRoot.OpenSubKey(".prg").GetValue(""))
-        Assert.Contains(Application.ExecutablePath & " ""%l""", Registry.ClassesRoot.OpenSubKey("prg_auto_file\shell\open\command").GetValue(""))
+        Assert.Equal("""" & Application.ExecutablePath & """ ""%l"" ", Registry.ClassesRoot.OpenSubKey("prg_auto_file\shell\open\command").GetValue(""))
     End Sub
 
     <Fact>
