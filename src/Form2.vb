@@ -142,15 +142,21 @@ Public Class Form2
 
     ''' <summary>
     ''' Converts bytes from prg into text in slices of about 70 ms, then lets Timer1 call again
-    ''' after 15 ms so the form stays responsive. start and h are Static, so each call carries on
-    ''' where the previous one stopped.
+    ''' after 15 ms so the form stays responsive. start, h, the unfinished run z and the last byte
+    ''' b2 are Static, so each call carries on where the previous one stopped.
     ''' </summary>
     Sub ladda()
         Static start As Integer
-        Dim z, nextstep As String
+        Static z As String
+        Static b2 As Integer
+        Dim nextstep As String
         Dim i As Integer
         Timer1.Stop()
-        If first Then start = Module1.hbp - 1
+        If first Then
+            start = Module1.hbp - 1
+            z = ""
+            b2 = -1
+        End If
         ' h is set only once and never reset, so Restore reuses it; at most 500000 bytes are
         ' scanned.
         Static h As Integer = -1
@@ -159,9 +165,7 @@ Public Class Form2
             If h > 500000 Then h = 500000
         End If
         Dim s As String = ""
-        z = ""
         nextstep = ""
-        Dim b2 As Integer = -1
         Dim sw As New Stopwatch
         sw.Start()
         Do
@@ -227,7 +231,7 @@ Public Class Form2
             End If
         Loop Until sw.ElapsedMilliseconds > 70
 
-        s = s + z
+        ' The unfinished run stays in z for the next slice.
         RichTextBox1.Text = RichTextBox1.Text + s
         ' Only the first slice moves the caret to the top; later slices leave the scroll position
         ' alone.

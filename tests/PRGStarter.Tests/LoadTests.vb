@@ -18,6 +18,24 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Sub TextLoadedInSlicesDropsShortRunsCutBetweenSlices()
+        Dim one As String = String.Concat(Enumerable.Repeat("AB" & vbNullChar, 100)) & "HELLO" & vbNullChar
+        Run({Save("long.seq", Ascii(String.Concat(Enumerable.Repeat(one, 1600))))},
+            Sub(f)
+                Dim w As Form2 = My.MyProject.Forms.Form2
+                ' Each load ends its slices at other bytes, so Restore loads it again.
+                For k = 1 To 8
+                    Do Until w.Button1.Enabled
+                        Application.DoEvents()
+                    Loop
+                    Assert.Equal(String.Concat(Enumerable.Repeat("hello" & vbLf, 1600)), w.RichTextBox1.Text)
+                    w.Button7.PerformClick()
+                Next
+                w.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Sub C64BasicStartsX64WithTheQuotedFile()
         Run({Save("game.prg", Basic(2049, Tok(153, """HI""")))},
             Sub(f)
