@@ -157,29 +157,29 @@ nad:
         ' Built once and cached: file name, disk image name and up to 4096 program bytes,
         ' lowercased and padded with two spaces so that the neighbours at b-1 and past the word
         ' always exist.
-        If file3 = "" Then
-            file3 = sfile + " "
-            If isd64 Then file3 &= d64file + " "
+        If searchtext = "" Then
+            searchtext = sfile + " "
+            If isd64 Then searchtext &= d64file + " "
             Dim d As Integer
             d = prg.Length - 1
             If d > 4096 Then d = 4096
             For c = hbp + 1 To d
-                file3 = file3 & Chr(prg(c))
+                searchtext = searchtext & Chr(prg(c))
             Next
-            file3 = "  " & file3.ToLower & "  "
+            searchtext = "  " & searchtext.ToLower & "  "
         End If
-        b = InStr(file3, ord)
+        b = InStr(searchtext, ord)
         Do Until b = 0
-            If intebokstav(Mid(file3, b + ord.Length, 1)) Then
+            If intebokstav(Mid(searchtext, b + ord.Length, 1)) Then
                 ' "3k" counts only when not preceded by a digit; other words count only when not
                 ' preceded by a letter.
                 If ord <> "3k" Then
-                    If intebokstav(Mid(file3, b - 1, 1)) Then score = score + 1
-                ElseIf Asc(Mid(file3, b - 1, 1)) < 48 Or Asc(Mid(file3, b - 1, 1)) > 57 Then
+                    If intebokstav(Mid(searchtext, b - 1, 1)) Then score = score + 1
+                ElseIf Asc(Mid(searchtext, b - 1, 1)) < 48 Or Asc(Mid(searchtext, b - 1, 1)) > 57 Then
                     score = score + 1
                 End If
             End If
-            b = InStr(b + 1, file3, ord)
+            b = InStr(b + 1, searchtext, ord)
         Loop
     End Function
     Public Function basiccheck(ByVal pet As Boolean) As Integer
@@ -614,7 +614,7 @@ nad:
         tedit = 0
         seq = -1
         hbp = 1
-        file3 = ""
+        searchtext = ""
         If type = ".t64" Then
             ' Start and end address at 2 and 4, the data's offset at 8, the name at 16.
             data.Add(d64(p + 2))

@@ -155,11 +155,11 @@ Partial Public Class Form1
             End If
         End If
         ' This runs at most once per day of the year. Live2 keeps the last day number, and an
-        ' unreadable file leaves iola1 empty, which triggers the check.
+        ' unreadable file leaves lastday empty, which triggers the check.
         If realsystem And Not settings = "" Then
-            Dim iola1 As String = ""
+            Dim lastday As String = ""
             Try
-                iola1 = My.Computer.FileSystem.ReadAllText(settings & "Live2")
+                lastday = My.Computer.FileSystem.ReadAllText(settings & "Live2")
             Catch
             End Try
             Try
@@ -167,7 +167,7 @@ Partial Public Class Form1
             Catch
 
             End Try
-            If Not iola1 = My.Computer.Clock.LocalTime.DayOfYear.ToString Then
+            If Not lastday = My.Computer.Clock.LocalTime.DayOfYear.ToString Then
                 Dim check As New ProcessStartInfo With {
                         .UseShellExecute = True,
                         .WorkingDirectory = Environment.CurrentDirectory,

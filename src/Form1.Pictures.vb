@@ -83,13 +83,13 @@ Partial Public Class Form1
     ''' 8*256 = 2049 and fil at 2149, so fil's first payload byte lands in mem(102), 100 bytes past
     ''' mem's first payload byte at mem(2).
     ''' </summary>
-    Public Sub inject(ByRef mem() As Byte, ByRef fil() As Byte, poo As Boolean)
+    Public Sub inject(ByRef mem() As Byte, ByRef fil() As Byte, p00 As Boolean)
         Dim st As Integer = 1
         Dim memAddr As Integer
         Dim filAddr As Integer
-        ' With poo set, the load address sits at hbp-1 and hbp, so any bytes before it are
+        ' With p00 set, the load address sits at hbp-1 and hbp, so any bytes before it are
         ' skipped.
-        If poo = True Then st = hbp
+        If p00 = True Then st = hbp
         memAddr = mem(0) + mem(1) * 256
         filAddr = fil(st - 1) + fil(st) * 256
         ' fil must load at or above mem's address and must end inside mem. Otherwise the index

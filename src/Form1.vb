@@ -265,7 +265,7 @@ Partial Public Class Form1
     Private Shared extname As String = ""
     Private Shared sum As Integer = 0
     Private Shared external As String = ""
-    Private Shared file3 As String = ""
+    Private Shared searchtext As String = ""
     Private Shared realsystem As Boolean = True
     Private Shared seq As Integer = -1
     Private Shared d64file As String = ""
