@@ -49,11 +49,9 @@ Partial Public Class Form1
         End If
     End Function
     Public Function regscore(ByVal reg As Byte, ByVal start As Integer, ByVal limit As Byte, ByVal limitstart As Byte) As Integer
-        Dim x As Integer
         ' Opcodes 140, 141 and 142 are 6502 STY, STA and STX absolute, so this counts stores to
         ' page reg, with the low byte in limitstart..limit.
-        x = score2(140, reg, start, limit, limitstart) + score2(141, reg, start, limit, limitstart) + score2(142, reg, start, limit, limitstart)
-        regscore = x
+        regscore = score2(140, reg, start, limit, limitstart) + score2(141, reg, start, limit, limitstart) + score2(142, reg, start, limit, limitstart)
     End Function
     Public Function score2(ByVal a As Byte, ByVal b As Byte, ByVal start As Integer, ByVal limit As Byte, ByVal limitstart As Byte) As Integer
         Dim result As Integer

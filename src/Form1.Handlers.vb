@@ -61,11 +61,10 @@ Partial Public Class Form1
             Exit Sub
         Else
             'where does the name of the execute file end and the name of the file loaded begin?
-            Dim gris As String = detta.ToLower()
             ' InStr gives the 1-based start of ".exe ", so adding 3 keeps the name up to "exe".
             ' For "x64.exe game.prg" it returns 4, first becomes "x64.exe" and second becomes the
             ' remaining 8 characters, "game.prg".
-            first = Strings.Left(detta, InStr(gris, ".exe ") + 3)
+            first = Strings.Left(detta, InStr(detta.ToLower(), ".exe ") + 3)
             second = Strings.Right(detta, detta.Length - first.Length - 1)
             If Not realsystem Then
                 ' When not running on the real system, ".exe" is dropped from the executable name.
@@ -188,7 +187,7 @@ Partial Public Class Form1
                 .UseShellExecute = True,
                 .WorkingDirectory = Environment.CurrentDirectory,
                 .FileName = Application.ExecutablePath,
-                .Arguments = CChar("" & Chr(34)) & My.Application.CommandLineArgs.Item(0) & Chr(34) & " tappos " & Str(tappos)
+                .Arguments = Chr(34) & My.Application.CommandLineArgs.Item(0) & Chr(34) & " tappos " & Str(tappos)
              }
             Try
                 Process.Start(reload)

@@ -1124,10 +1124,9 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Keeps the name up to three characters past its last dot, so "game.prg1" gives "game.prg".
-    ''' With no dot, InStrRev returns 0 and only the first three characters remain. Without an As
-    ''' clause the result is typed Object.
+    ''' With no dot, InStrRev returns 0 and only the first three characters remain.
     ''' </summary>
-    Function stripname(ByVal name As String)
+    Function stripname(ByVal name As String) As String
         Return Strings.Left(name, InStrRev(name, ".") + 3)
     End Function
 

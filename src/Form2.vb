@@ -285,7 +285,6 @@ Public Class Form2
         Button4.Enabled = opt
         Button5.Enabled = opt
         Button6.Enabled = opt
-        Button6.Enabled = opt
         Button7.Enabled = opt
     End Sub
 
